@@ -12,6 +12,22 @@ Public Class Tests
     End Sub
 
     <Fact>
+    Public Sub CorruptUserSettingsFailTheMainWindowWithTheFilesPath()
+        My.Settings.MainFormSize = New Drawing.Size(300, 200)
+        My.Settings.Save()
+        Dim file As String = (From f In IO.Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "user.config", IO.SearchOption.AllDirectories) Order By IO.File.GetLastWriteTimeUtc(f)).Last()
+        IO.File.WriteAllText(file, "<<<garbage")
+        Try
+            My.Settings.Reload()
+            Dim ex = Assert.Throws(Of InvalidOperationException)(Function() My.Forms.MainForm)
+            Assert.Equal(file, Assert.IsType(Of ConfigurationErrorsException)(ex.InnerException).Filename)
+        Finally
+            IO.File.Delete(file)
+            My.Settings.Reload()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UIThreadHelpersRunCodeOnTheControlsThread()
         Using control As New Control()
             control.CreateControl()
