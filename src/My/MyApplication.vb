@@ -9,7 +9,7 @@ Namespace My
                 ' Forces the user settings file to be read here, so corruption is caught now.
                 My.Settings.Reload()
                 Me.MainForm = My.Forms.MainForm
-            Catch ex As InvalidOperationException
+            Catch ex As InvalidOperationException When TypeOf ex.InnerException Is ConfigurationErrorsException
                 ' Takes the settings error carrying the corrupt file's path: two levels down on .NET Framework, one on Mono.
                 Dim settingsFile As String = CType(If(TryCast(ex.InnerException.InnerException, ConfigurationErrorsException), ex.InnerException), ConfigurationErrorsException).Filename
                 If MessageBox.Show(My.Application.Info.Title & " has detected that your user settings file has become corrupted. This may be due to a crash or improper exiting of the program. " & My.Application.Info.Title & " must reset your user settings in order to continue." & vbLf & vbLf & "Click Yes to reset your user settings and continue." & vbLf & vbLf & "Click No if you wish to attempt manual repair or to rescue information before proceeding.", "Corrupt user settings", MessageBoxButtons.YesNo, MessageBoxIcon.Error) = DialogResult.Yes Then
